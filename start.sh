@@ -6,6 +6,7 @@ cd "$(dirname "$0")"
 port=${PORT:-8080}
 site=$PWD/src
 run=$(mktemp -d)
+chmod 755 "$run"
 trap 'kill $(jobs -p) 2>/dev/null; rm -rf "$run"' EXIT
 cat > "$run/nginx.conf" <<CONF
 daemon off;
