@@ -24,7 +24,8 @@ Public Class Sitio
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        proceso.Kill(True)
+        Process.Start("kill", proceso.Id.ToString()).WaitForExit()
+        proceso.WaitForExit()
     End Sub
 End Class
 
