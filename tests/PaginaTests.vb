@@ -1,5 +1,5 @@
 ''' <summary>
-''' Each job of the page, through its postbacks, on the site started as the README says.
+''' What the page does, through its postbacks, on the site started as the README says.
 ''' </summary>
 Public Class PaginaTests
     Implements IClassFixture(Of Sitio)
